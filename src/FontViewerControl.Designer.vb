@@ -1,0 +1,11 @@
+Partial Class FontViewerControl
+
+    Private Sub InitializeComponent()
+        '
+        'FontViewerControl
+        '
+        Me.Name = "FontViewerControl"
+
+    End Sub
+
+End Class
