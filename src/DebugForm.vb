@@ -34,8 +34,8 @@ Public Class DebugForm
     ''' Loaded when the form is constructed, so a missing file in the resources folder makes
     ''' construction fail rather than Paint.
     ''' </summary>
-    Private l_img_Header As Image = Image.FromFile(Application.StartupPath & "\resources\debugheader.png")
-    Private l_img_Footer As Image = Image.FromFile(Application.StartupPath & "\resources\footer.png")
+    Private l_img_Header As Image = Image.FromFile(Application.StartupPath & "/resources/debugheader.png")
+    Private l_img_Footer As Image = Image.FromFile(Application.StartupPath & "/resources/footer.png")
 
 #End Region
 
@@ -102,8 +102,8 @@ Public Class DebugForm
 
         ' Setup close button
         l_gbc_Close = New GraphicButtonControl
-        l_gbc_Close.ImageNormal = Image.FromFile(Application.StartupPath & "\resources\b_close_n.png")
-        l_gbc_Close.ImageOver = Image.FromFile(Application.StartupPath & "\resources\b_close_o.png")
+        l_gbc_Close.ImageNormal = Image.FromFile(Application.StartupPath & "/resources/b_close_n.png")
+        l_gbc_Close.ImageOver = Image.FromFile(Application.StartupPath & "/resources/b_close_o.png")
         ' Placed 5 pixels in from the bottom-right corner using the size at Load; a later resize
         ' does not move it.
         l_gbc_Close.Top = Me.Height - l_gbc_Close.Height - 5

@@ -379,7 +379,7 @@ Public Class FontViewerControl
             ' skipped.
             For Each l_obj_FileInfo In l_obj_DirectoryInfo.GetFileSystemInfos(l_str_Filter)
                 Try
-                    g_obj_PrivateFonts.AddFontFile(FontPath & "\" & l_obj_FileInfo.Name)
+                    g_obj_PrivateFonts.AddFontFile(FontPath & "/" & l_obj_FileInfo.Name)
                 Catch
                 End Try
             Next

@@ -55,9 +55,9 @@ Public Class PersonaliseForm
         ' Image.FromFile throws if a resource file is missing.
         l_gbc_Ok = New GraphicButtonControl
         l_gbc_Ok.Mode = g_enum_ButtonMode.Normal
-        l_gbc_Ok.ImageNormal = Image.FromFile(Application.StartupPath & "\resources\buttonnormal.png")
-        l_gbc_Ok.ImageOver = Image.FromFile(Application.StartupPath & "\resources\buttonover.png")
-        l_gbc_Ok.ImageOverlay = Image.FromFile(Application.StartupPath & "\resources\overlay_ok.png")
+        l_gbc_Ok.ImageNormal = Image.FromFile(Application.StartupPath & "/resources/buttonnormal.png")
+        l_gbc_Ok.ImageOver = Image.FromFile(Application.StartupPath & "/resources/buttonover.png")
+        l_gbc_Ok.ImageOverlay = Image.FromFile(Application.StartupPath & "/resources/overlay_ok.png")
         ' Places the button 5 pixels in from the bottom-right corner, using the button's own size.
         l_gbc_Ok.Top = Me.Height - l_gbc_Ok.Height - 5
         l_gbc_Ok.Left = Me.Width - l_gbc_Ok.Width - 5

@@ -53,9 +53,9 @@ Public Class PreferencesForm
 
         l_gbc_Close = New GraphicButtonControl
         l_gbc_Close.Mode = g_enum_ButtonMode.Normal
-        l_gbc_Close.ImageNormal = System.Drawing.Image.FromFile(Application.StartupPath & "\resources\buttonnormal.png")
-        l_gbc_Close.ImageOver = System.Drawing.Image.FromFile(Application.StartupPath & "\resources\buttonover.png")
-        l_gbc_Close.ImageOverlay = System.Drawing.Image.FromFile(Application.StartupPath & "\resources\overlay_close.png")
+        l_gbc_Close.ImageNormal = System.Drawing.Image.FromFile(Application.StartupPath & "/resources/buttonnormal.png")
+        l_gbc_Close.ImageOver = System.Drawing.Image.FromFile(Application.StartupPath & "/resources/buttonover.png")
+        l_gbc_Close.ImageOverlay = System.Drawing.Image.FromFile(Application.StartupPath & "/resources/overlay_close.png")
         l_gbc_Close.Top = Me.Height - l_gbc_Close.Height - 5
         l_gbc_Close.Left = Me.Width - l_gbc_Close.Width - 5
         l_gbc_Close.ToolTip = "Close the skin browser window without changing the current skin"
@@ -65,9 +65,9 @@ Public Class PreferencesForm
 
         l_gbc_Apply = New GraphicButtonControl
         l_gbc_Apply.Mode = g_enum_ButtonMode.Normal
-        l_gbc_Apply.ImageNormal = System.Drawing.Image.FromFile(Application.StartupPath & "\resources\buttonnormal.png")
-        l_gbc_Apply.ImageOver = System.Drawing.Image.FromFile(Application.StartupPath & "\resources\buttonover.png")
-        l_gbc_Apply.ImageOverlay = System.Drawing.Image.FromFile(Application.StartupPath & "\resources\overlay_apply.png")
+        l_gbc_Apply.ImageNormal = System.Drawing.Image.FromFile(Application.StartupPath & "/resources/buttonnormal.png")
+        l_gbc_Apply.ImageOver = System.Drawing.Image.FromFile(Application.StartupPath & "/resources/buttonover.png")
+        l_gbc_Apply.ImageOverlay = System.Drawing.Image.FromFile(Application.StartupPath & "/resources/overlay_apply.png")
         l_gbc_Apply.Top = Me.Height - l_gbc_Apply.Height - 5
         ' Sits left of Close, so Close must be positioned first.
         l_gbc_Apply.Left = l_gbc_Close.Left - l_gbc_Apply.Width - 5

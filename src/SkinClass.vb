@@ -668,7 +668,7 @@ Public Class SkinClass
     End Property
 
     ''' <summary>
-    ''' Reads &lt;StartupPath&gt;\Skins\&lt;l_str_SkinDir&gt;\skin.xml into this object. If the file
+    ''' Reads &lt;StartupPath&gt;/Skins/&lt;l_str_SkinDir&gt;/skin.xml into this object. If the file
     ''' cannot be loaded or parsed, nothing is changed and the previous theme's values, buttons and
     ''' colour schemes all stay. Once parsing starts, a bad value in the file throws out of this
     ''' method part-way through, leaving fields set before it from the new theme and fields after it
@@ -687,10 +687,10 @@ Public Class SkinClass
         Dim l_str_Mode As String
 
         l_bol_XmlLoaded = False
-        ' The trailing backslash matters because image names from the XML are appended straight
-        ' onto this path. For example, StartupPath "C:\App" and dir "Blue" give
-        ' "C:\App\Skins\Blue\", and "bg.png" then resolves to "C:\App\Skins\Blue\bg.png".
-        l_str_SkinPath = Application.StartupPath & "\Skins\" & l_str_SkinDir & "\"
+        ' The trailing slash matters because image names from the XML are appended straight
+        ' onto this path. For example, StartupPath "C:/App" and dir "Blue" give
+        ' "C:/App/Skins/Blue/", and "bg.png" then resolves to "C:/App/Skins/Blue/bg.png".
+        l_str_SkinPath = Application.StartupPath & "/Skins/" & l_str_SkinDir & "/"
         l_str_SkinDescFile = l_str_SkinPath & "skin.xml"
 
         'Check whether the theme description file can be found

@@ -34,9 +34,9 @@ Public Class SplashForm
         'Try button
         l_gbc_Try = New GraphicButtonControl()
         l_gbc_Try.Mode = g_enum_ButtonMode.Normal
-        l_gbc_Try.ImageNormal = Image.FromFile(Application.StartupPath & "\resources\buttonnormal.png")
-        l_gbc_Try.ImageOver = Image.FromFile(Application.StartupPath & "\resources\buttonover.png")
-        l_gbc_Try.ImageOverlay = Image.FromFile(Application.StartupPath & "\resources\overlay_try.png")
+        l_gbc_Try.ImageNormal = Image.FromFile(Application.StartupPath & "/resources/buttonnormal.png")
+        l_gbc_Try.ImageOver = Image.FromFile(Application.StartupPath & "/resources/buttonover.png")
+        l_gbc_Try.ImageOverlay = Image.FromFile(Application.StartupPath & "/resources/overlay_try.png")
         ' Buttons sit 5 pixels from the bottom edge. Right to left: Try, Buy, EULA. With a
         ' 600-wide form and 100-wide buttons, Try.Left is 495 and Buy.Left is 390.
         l_gbc_Try.Top = Me.Height - l_gbc_Try.Height - 5
@@ -48,9 +48,9 @@ Public Class SplashForm
         'Buy button
         l_gbc_Buy = New GraphicButtonControl()
         l_gbc_Buy.Mode = g_enum_ButtonMode.Normal
-        l_gbc_Buy.ImageNormal = Image.FromFile(Application.StartupPath & "\resources\buttonnormal.png")
-        l_gbc_Buy.ImageOver = Image.FromFile(Application.StartupPath & "\resources\buttonover.png")
-        l_gbc_Buy.ImageOverlay = Image.FromFile(Application.StartupPath & "\resources\overlay_buy.png")
+        l_gbc_Buy.ImageNormal = Image.FromFile(Application.StartupPath & "/resources/buttonnormal.png")
+        l_gbc_Buy.ImageOver = Image.FromFile(Application.StartupPath & "/resources/buttonover.png")
+        l_gbc_Buy.ImageOverlay = Image.FromFile(Application.StartupPath & "/resources/overlay_buy.png")
         l_gbc_Buy.Top = Me.Height - l_gbc_Buy.Height - 5
         l_gbc_Buy.Left = l_gbc_Try.Left - l_gbc_Buy.Width - 5
         l_gbc_Buy.ToolTip = ""
@@ -60,9 +60,9 @@ Public Class SplashForm
         'EULA button
         l_gbc_EULA = New GraphicButtonControl()
         l_gbc_EULA.Mode = g_enum_ButtonMode.Normal
-        l_gbc_EULA.ImageNormal = Image.FromFile(Application.StartupPath & "\resources\buttonnormal.png")
-        l_gbc_EULA.ImageOver = Image.FromFile(Application.StartupPath & "\resources\buttonover.png")
-        l_gbc_EULA.ImageOverlay = Image.FromFile(Application.StartupPath & "\resources\overlay_eula.png")
+        l_gbc_EULA.ImageNormal = Image.FromFile(Application.StartupPath & "/resources/buttonnormal.png")
+        l_gbc_EULA.ImageOver = Image.FromFile(Application.StartupPath & "/resources/buttonover.png")
+        l_gbc_EULA.ImageOverlay = Image.FromFile(Application.StartupPath & "/resources/overlay_eula.png")
         l_gbc_EULA.Top = Me.Height - l_gbc_EULA.Height - 5
         l_gbc_EULA.Left = l_gbc_Buy.Left - l_gbc_EULA.Width - 5
         l_gbc_EULA.ToolTip = ""
@@ -72,9 +72,9 @@ Public Class SplashForm
         'Personalise
         l_gbc_Pers = New GraphicButtonControl()
         l_gbc_Pers.Mode = g_enum_ButtonMode.Normal
-        l_gbc_Pers.ImageNormal = Image.FromFile(Application.StartupPath & "\resources\bigbuttonnormal.png")
-        l_gbc_Pers.ImageOver = Image.FromFile(Application.StartupPath & "\resources\bigbuttonover.png")
-        l_gbc_Pers.ImageOverlay = Image.FromFile(Application.StartupPath & "\resources\overlay_personalise.png")
+        l_gbc_Pers.ImageNormal = Image.FromFile(Application.StartupPath & "/resources/bigbuttonnormal.png")
+        l_gbc_Pers.ImageOver = Image.FromFile(Application.StartupPath & "/resources/bigbuttonover.png")
+        l_gbc_Pers.ImageOverlay = Image.FromFile(Application.StartupPath & "/resources/overlay_personalise.png")
         l_gbc_Pers.Top = Me.Height - l_gbc_Pers.Height - 5
         ' Personalise sits alone at the bottom-left corner.
         l_gbc_Pers.Left = 5

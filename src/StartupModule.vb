@@ -213,7 +213,7 @@ Module StartupModule
         Dim l_Item As System.IO.DirectoryInfo
         ' Each folder directly under Skins counts as one skin, and subfolders inside those folders
         ' are not searched.
-        l_DirInfo = New System.IO.DirectoryInfo(Application.StartupPath + "\Skins\")
+        l_DirInfo = New System.IO.DirectoryInfo(Application.StartupPath + "/Skins/")
         OutputDebugInformation("Scanning Directories: " + l_DirInfo.ToString)
 
         'Clear out the skin list
@@ -223,7 +223,7 @@ Module StartupModule
         Try
             For Each l_Item In l_DirInfo.GetDirectories()
                 OutputDebugInformation("Found Skin Directory: " + l_Item.ToString)
-                g_SkinBrowserForm.cmb_AvailableSkins.Items.Add(l_Item.ToString)
+                g_SkinBrowserForm.cmb_AvailableSkins.Items.Add(l_Item.Name)
             Next
         Catch
             ' The list was cleared before scanning, so a failure leaves only the skins added
@@ -475,7 +475,7 @@ Module StartupModule
         l_obj_ProcessInfo = New ProcessStartInfo
         l_obj_ProcessInfo.WindowStyle = ProcessWindowStyle.Normal
         ' The help page is opened in Internet Explorer by name, not through the default browser.
-        Process.Start("IExplore.exe", Application.StartupPath + "\help\help1.html")
+        Process.Start("IExplore.exe", Application.StartupPath + "/help/help1.html")
     End Sub
 
     '***********************************************************************************************
@@ -498,7 +498,7 @@ Module StartupModule
         l_obj_ProcessInfo = New ProcessStartInfo
         l_obj_ProcessInfo.WindowStyle = ProcessWindowStyle.Normal
         ' The EULA opens with whatever program Windows associates with .rtf files.
-        Process.Start(Application.StartupPath + "\eula.rtf")
+        Process.Start(Application.StartupPath + "/eula.rtf")
     End Sub
 
     '***********************************************************************************************
@@ -510,7 +510,7 @@ Module StartupModule
         ' With no resolver, external DTDs and entities named in unicode.xml are not fetched.
         l_obj_XMLDocument.XmlResolver = Nothing
         Dim l_boo_Result As Boolean = False
-        Dim l_str_FileName As String = Application.StartupPath & "\" & "unicode.xml"
+        Dim l_str_FileName As String = Application.StartupPath & "/" & "unicode.xml"
 
         Try
             l_obj_XMLDocument.Load(l_str_FileName)
