@@ -1,0 +1,203 @@
+Imports System.Reflection
+
+''' <summary>
+''' Runs the program's own start-up (RunApp, as Main calls it) before each test and drives the
+''' buttons as the program places them. Trial mode only: no licence number here passes.
+''' </summary>
+<TestFixture>
+Public Class ProgramTests
+
+    <SetUp>
+    Public Sub StartAsMainDoes()
+        RunApp()
+    End Sub
+
+    Private Shared Sub ClickButton(ByVal l_gbc_Button As GraphicButtonControl)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(l_gbc_Button, New Object() {EventArgs.Empty})
+    End Sub
+
+    Private Shared Function SkinButton(ByVal l_enum_Action As g_enum_Actions) As GraphicButtonControl
+        For Each l_obj_Control As Control In g_MainForm.Controls
+            If TypeOf l_obj_Control Is GraphicButtonControl AndAlso CType(l_obj_Control, GraphicButtonControl).Action = l_enum_Action Then Return CType(l_obj_Control, GraphicButtonControl)
+        Next
+        Throw New AssertionException("no skin button for " & l_enum_Action.ToString)
+    End Function
+
+    ''' <summary>The dialog's buttons from right to left, as their Load placed them.</summary>
+    Private Shared Function DialogButtons(ByVal l_frm_Form As Form) As List(Of GraphicButtonControl)
+        Dim l_lst_Buttons As New List(Of GraphicButtonControl)(l_frm_Form.Controls.OfType(Of GraphicButtonControl)())
+        l_lst_Buttons.Sort(Function(a, b) b.Left.CompareTo(a.Left))
+        Return l_lst_Buttons
+    End Function
+
+    Private Shared Function ViewerCurrentFont() As Integer
+        Return CInt(GetType(FontViewerControl).GetField("l_int_CurrentFont", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(g_obj_FontViewerControl))
+    End Function
+
+    <Test>
+    Public Sub RunAppLoadsPreferencesUnicodeAndDefaultSkin()
+        Assert.AreEqual("Default", g_Skin.SkinName)
+        Assert.AreEqual("Default", g_Prefs.CurrentSkin)
+        Assert.AreEqual(New Size(640, 480), g_MainForm.Size)
+        Assert.AreEqual(22, g_Skin.Buttons.Count)
+        For Each l_gbc_Button As GraphicButtonControl In g_Skin.Buttons
+            Assert.IsTrue(g_MainForm.Controls.Contains(l_gbc_Button))
+        Next
+        Assert.IsNotEmpty(g_Prefs.PreviewText)
+        Assert.AreEqual(g_Prefs.PreviewText, g_tb_PreviewTextBox.Text)
+        Assert.AreEqual(g_Prefs.PreviewFontSize.ToString, g_tb_PreviewFontSizeBox.Text)
+        Assert.IsTrue(g_MainForm.Controls.Contains(g_obj_FontViewerControl))
+        Assert.Greater(g_UnicodeCharacterSets.Count, 0)
+
+        ' The viewer's letter menu lists the installed families.
+        Dim l_str_Family As String = New Text.InstalledFontCollection().Families(0).Name
+        Dim l_boo_Listed As Boolean = False
+        For Each l_mnu_Letter As MenuItem In g_obj_FontViewerControl.ContextMenu.MenuItems
+            For Each l_mnu_Font As MenuItem In l_mnu_Letter.MenuItems
+                If l_mnu_Font.Text = l_str_Family Then l_boo_Listed = True
+            Next
+        Next
+        Assert.IsTrue(l_boo_Listed, l_str_Family & " is not listed")
+
+        g_Grabber.CaptureScreen(New Rectangle(10, 20, 30, 40))
+        Assert.AreEqual(New Size(30, 40), g_Grabber.oBackground.Size)
+    End Sub
+
+    <Test>
+    Public Sub StyleButtonTogglesPreferenceMenuAndItsOwnCheck()
+        Dim l_gbc_Bold As GraphicButtonControl = SkinButton(g_enum_Actions.ShowBoldStyle)
+        Dim l_boo_Before As Boolean = g_Prefs.ShowBoldFontStyle
+        Assert.AreEqual(l_boo_Before, l_gbc_Bold.Checked)
+
+        ClickButton(l_gbc_Bold)
+
+        Assert.AreEqual(Not l_boo_Before, g_Prefs.ShowBoldFontStyle)
+        Assert.AreEqual(Not l_boo_Before, g_mnu_ShowBold.Checked)
+        Assert.AreEqual(Not l_boo_Before, l_gbc_Bold.Checked)
+        Assert.AreEqual(Not l_boo_Before, g_obj_FontViewerControl.ShowBoldFontStyle)
+    End Sub
+
+    <Test>
+    Public Sub FontSizeButtonsChangeTheSizeBoxAndNeverGoBelowOne()
+        Dim l_int_Size As Integer = CInt(g_tb_PreviewFontSizeBox.Text)
+        ClickButton(SkinButton(g_enum_Actions.FontSizeUp))
+        Assert.AreEqual((l_int_Size + 1).ToString, g_tb_PreviewFontSizeBox.Text)
+
+        g_tb_PreviewFontSizeBox.Text = "1"
+        ClickButton(SkinButton(g_enum_Actions.FontSizeDown))
+        Assert.AreEqual("1", g_tb_PreviewFontSizeBox.Text)
+        Assert.AreEqual(1, g_obj_FontViewerControl.PreviewFontSize)
+    End Sub
+
+    <Test>
+    Public Sub ScrollButtonsMoveTheViewerWithinTheList()
+        Assert.AreEqual(0, ViewerCurrentFont())
+        ClickButton(SkinButton(g_enum_Actions.ScrollDownSlow))
+        Assert.AreEqual(1, ViewerCurrentFont())
+        ClickButton(SkinButton(g_enum_Actions.ScrollUpFast))
+        ClickButton(SkinButton(g_enum_Actions.ScrollUpFast))
+        Assert.AreEqual(0, ViewerCurrentFont())
+    End Sub
+
+    <Test>
+    Public Sub UpdatePreviewTakesTheBoxesTextAndSize()
+        g_tb_PreviewTextBox.Text = "Sphinx of black quartz"
+        g_tb_PreviewFontSizeBox.Text = "17"
+        ClickButton(SkinButton(g_enum_Actions.UpdatePreview))
+        Assert.AreEqual("Sphinx of black quartz", g_obj_FontViewerControl.PreviewText)
+        Assert.AreEqual(17, g_obj_FontViewerControl.PreviewFontSize)
+    End Sub
+
+    <Test>
+    Public Sub SwitchViewModeTurnsTheCharacterMapOnAndOff()
+        Dim l_gbc_Switch As GraphicButtonControl = SkinButton(g_enum_Actions.SwitchViewMode)
+        ClickButton(l_gbc_Switch)
+        Assert.AreEqual(g_enum_ViewMode.ShowCharMap, g_obj_FontViewerControl.ViewMode)
+        Assert.AreEqual(g_UnicodeCharacterSets(0).Name, g_obj_FontViewerControl.UnicodeCharacterSet.Name)
+        Assert.IsTrue(g_obj_FontViewerControl.l_obj_Unicodes.Enabled)
+        ClickButton(l_gbc_Switch)
+        Assert.AreEqual(g_enum_ViewMode.ShowFonts, g_obj_FontViewerControl.ViewMode)
+        Assert.IsFalse(g_obj_FontViewerControl.l_obj_Unicodes.Enabled)
+    End Sub
+
+    <Test>
+    Public Sub SplashTryShowsTheMainWindow()
+        g_SplashForm.Show()
+        ClickButton(DialogButtons(g_SplashForm)(0))
+        Assert.IsFalse(g_SplashForm.Visible)
+        Assert.IsTrue(g_MainForm.Visible)
+        g_MainForm.Hide()
+    End Sub
+
+    <Test>
+    Public Sub PreferencesApplySetsBackGroundPaintFromItsCheckBox()
+        g_PrefsForm.Show()
+        Dim l_chk_Paint As CheckBox = g_PrefsForm.Controls.OfType(Of CheckBox)().First()
+        Dim l_gbc_Apply As GraphicButtonControl = DialogButtons(g_PrefsForm)(1)
+
+        l_chk_Paint.Checked = True
+        ClickButton(l_gbc_Apply)
+        Assert.IsTrue(g_Prefs.BackGroundPaint)
+        Assert.IsFalse(g_PrefsForm.Visible)
+
+        l_chk_Paint.Checked = False
+        ClickButton(l_gbc_Apply)
+        Assert.IsFalse(g_Prefs.BackGroundPaint)
+    End Sub
+
+    <Test>
+    Public Sub PersonaliseOkRefusesAWrongNumber()
+        Dim l_frm_Personalise As New PersonaliseForm
+        l_frm_Personalise.Show()
+        l_frm_Personalise.Controls.OfType(Of TextBox)().First().Text = "1-2-3-4"
+        Dim l_str_Before As String = g_Prefs.LicenseNumber
+
+        ' The refusal is a modal message box; this closes it once it is open.
+        Dim l_obj_Timer As New Timer
+        l_obj_Timer.Interval = 500
+        AddHandler l_obj_Timer.Tick, Sub()
+                                         For Each l_frm_Open As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                             If l_frm_Open.Modal Then l_frm_Open.Close()
+                                         Next
+                                     End Sub
+        l_obj_Timer.Start()
+        ClickButton(DialogButtons(l_frm_Personalise)(0))
+        l_obj_Timer.Stop()
+
+        Assert.AreEqual(l_str_Before, g_Prefs.LicenseNumber)
+        Assert.IsTrue(l_frm_Personalise.IsDisposed)
+    End Sub
+
+    <Test>
+    Public Sub SkinBrowserApplySwitchesSkinAndCloseKeepsIt()
+        ' A second skin beside Default: the same files, another name and size.
+        Dim l_str_Second As String = Application.StartupPath & "/Skins/Second"
+        Directory.CreateDirectory(l_str_Second)
+        For Each l_str_File As String In Directory.GetFiles(Application.StartupPath & "/Skins/Default")
+            File.Copy(l_str_File, l_str_Second & "/" & Path.GetFileName(l_str_File), True)
+        Next
+        File.WriteAllText(l_str_Second & "/skin.xml", File.ReadAllText(l_str_Second & "/skin.xml").Replace("<SkinName>Default<", "<SkinName>Second<").Replace("<Width>640<", "<Width>700<"))
+        Try
+            PopulateAvailableSkinList()
+            g_SkinBrowserForm.Show()
+            g_SkinBrowserForm.cmb_AvailableSkins.SelectedItem = "Second"
+            ClickButton(DialogButtons(g_SkinBrowserForm)(1))
+
+            Assert.AreEqual("Second", g_Skin.SkinName)
+            Assert.AreEqual("Second", g_Prefs.CurrentSkin)
+            Assert.AreEqual(700, g_MainForm.Width)
+            Assert.IsTrue(g_MainForm.Controls.Contains(g_Skin.Buttons.Item(0)))
+            Assert.IsFalse(g_SkinBrowserForm.Visible)
+
+            g_SkinBrowserForm.Show()
+            g_SkinBrowserForm.cmb_AvailableSkins.SelectedItem = "Default"
+            ClickButton(DialogButtons(g_SkinBrowserForm)(0))
+            Assert.AreEqual("Second", g_Skin.SkinName)
+            Assert.AreEqual(700, g_MainForm.Width)
+            Assert.IsFalse(g_SkinBrowserForm.Visible)
+        Finally
+            Directory.Delete(l_str_Second, True)
+        End Try
+    End Sub
+
+End Class
