@@ -93,11 +93,14 @@ Public Class GraphicButtonControl
     Protected Overrides Sub OnMouseEnter(ByVal e As System.EventArgs)
         l_boo_MouseOver = True
         Me.Invalidate()
+        ' The base raises MouseEnter and MouseLeave, which the tooltip listens to.
+        MyBase.OnMouseEnter(e)
     End Sub
 
     Protected Overrides Sub OnMouseLeave(ByVal e As System.EventArgs)
         l_boo_MouseOver = False
         Me.Invalidate()
+        MyBase.OnMouseLeave(e)
     End Sub
 
     ''' <summary>
