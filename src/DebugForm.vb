@@ -51,6 +51,8 @@ Public Class DebugForm
 
     Public Sub OutputDebugInformation(ByVal l_str_Text As String)
 
+        tb_DebugText.AppendText(l_str_Text & Environment.NewLine)
+
     End Sub
 
     Private Sub DebugFormPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint

@@ -201,6 +201,12 @@ Module StartupModule
     '* Description: Displays debug information to the user.                                         *
     '***********************************************************************************************
     Public Sub OutputDebugInformation(ByVal l_str_Text As String)
+        If g_boo_DebugMode Then
+            ' A closed debug window is disposed, so a new one takes its place.
+            If g_DebugForm Is Nothing OrElse g_DebugForm.IsDisposed Then g_DebugForm = New DebugForm
+            g_DebugForm.Show()
+            g_DebugForm.OutputDebugInformation(l_str_Text)
+        End If
     End Sub
 
     '***********************************************************************************************

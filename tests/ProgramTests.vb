@@ -226,4 +226,15 @@ Public Class ProgramTests
         End Try
     End Sub
 
+    <Test>
+    Public Sub DebugFormShowsEachTextAsALineInOrder()
+        Dim l_frm_Debug As New DebugForm
+        l_frm_Debug.OutputDebugInformation("first")
+        l_frm_Debug.OutputDebugInformation("second")
+        Dim l_str_Lines As String() = l_frm_Debug.Controls.OfType(Of TextBox)().First().Lines
+        Assert.AreEqual("first", l_str_Lines(0))
+        Assert.AreEqual("second", l_str_Lines(1))
+        l_frm_Debug.Dispose()
+    End Sub
+
 End Class
