@@ -237,4 +237,32 @@ Public Class ProgramTests
         l_frm_Debug.Dispose()
     End Sub
 
+    <Test>
+    Public Sub WindowButtonsOpenPreferencesAndTheSkinBrowser()
+        ClickButton(SkinButton(g_enum_Actions.ShowPreferences))
+        Assert.IsTrue(g_PrefsForm.Visible)
+        ClickButton(SkinButton(g_enum_Actions.ShowSkinBrowser))
+        Assert.IsTrue(g_SkinBrowserForm.Visible)
+        g_PrefsForm.Hide()
+        g_SkinBrowserForm.Hide()
+    End Sub
+
+    <Test>
+    Public Sub AFontDirectoryListsItsTrueTypeFontsAndResetGoesBackToTheInstalledOnes()
+        Dim l_str_Folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(l_str_Folder)
+        File.Copy("/usr/share/fonts/truetype/dejavu/DejaVuSans.ttf", l_str_Folder & "/DejaVuSans.ttf")
+        Try
+            g_obj_FontViewerControl.FontPath = l_str_Folder
+            g_obj_FontViewerControl.GeneratePreview()
+            Assert.AreEqual(1, g_obj_PrivateFonts.Families.Length)
+            Assert.AreEqual("DejaVu Sans", g_obj_PrivateFonts.Families(0).Name)
+
+            ClickButton(SkinButton(g_enum_Actions.ResetDefaultFontDir))
+            Assert.AreEqual("", g_obj_FontViewerControl.FontPath)
+        Finally
+            Directory.Delete(l_str_Folder, True)
+        End Try
+    End Sub
+
 End Class
