@@ -503,8 +503,8 @@ Module StartupModule
         Dim l_obj_ProcessInfo As ProcessStartInfo
         l_obj_ProcessInfo = New ProcessStartInfo
         l_obj_ProcessInfo.WindowStyle = ProcessWindowStyle.Normal
-        ' The EULA opens with whatever program Windows associates with .rtf files.
-        Process.Start(Application.StartupPath + "/eula.rtf")
+        ' The EULA is opened in WordPad (write.exe) by name, not through the .rtf file association.
+        Process.Start("write.exe", Application.StartupPath + "/eula.rtf")
     End Sub
 
     '***********************************************************************************************

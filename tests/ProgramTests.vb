@@ -200,30 +200,44 @@ Public Class ProgramTests
         End Try
     End Sub
 
-    <Test>
-    Public Sub ShowHelpPassesTheHelpPageToIExplore()
-        ' A folder on PATH holds an IExplore.exe of this test's own that records its argument.
+    ''' <summary>
+    ''' Runs l_del_Job with a folder first on PATH that holds a program of this test's own, named
+    ''' l_str_Program, which records its argument; returns that argument.
+    ''' </summary>
+    Private Shared Function ArgumentPassedTo(ByVal l_str_Program As String, ByVal l_del_Job As Action) As String
         Dim l_str_Folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Directory.CreateDirectory(l_str_Folder)
         Dim l_str_Record As String = l_str_Folder & "/argument"
-        File.WriteAllText(l_str_Folder & "/IExplore.exe", "#!/bin/sh" & vbLf & "echo ""$1"" > " & l_str_Record & ".part && mv " & l_str_Record & ".part " & l_str_Record & vbLf)
-        Process.Start("chmod", "+x " & l_str_Folder & "/IExplore.exe").WaitForExit()
+        File.WriteAllText(l_str_Folder & "/" & l_str_Program, "#!/bin/sh" & vbLf & "echo ""$1"" > " & l_str_Record & ".part && mv " & l_str_Record & ".part " & l_str_Record & vbLf)
+        Process.Start("chmod", "+x " & l_str_Folder & "/" & l_str_Program).WaitForExit()
         Dim l_str_Path As String = Environment.GetEnvironmentVariable("PATH")
         Environment.SetEnvironmentVariable("PATH", l_str_Folder & ":" & l_str_Path)
         Try
-            ShowHelp()
+            l_del_Job()
             Dim l_int_Wait As Integer = 0
             While Not File.Exists(l_str_Record) AndAlso l_int_Wait < 100
                 Threading.Thread.Sleep(100)
                 l_int_Wait += 1
             End While
-            Dim l_str_Page As String = File.ReadAllText(l_str_Record).Trim()
-            Assert.AreEqual(Application.StartupPath & "/help/help1.html", l_str_Page)
-            Assert.IsTrue(File.Exists(l_str_Page))
+            Return File.ReadAllText(l_str_Record).Trim()
         Finally
             Environment.SetEnvironmentVariable("PATH", l_str_Path)
             Directory.Delete(l_str_Folder, True)
         End Try
+    End Function
+
+    <Test>
+    Public Sub ShowHelpPassesTheHelpPageToIExplore()
+        Dim l_str_Page As String = ArgumentPassedTo("IExplore.exe", AddressOf ShowHelp)
+        Assert.AreEqual(Application.StartupPath & "/help/help1.html", l_str_Page)
+        Assert.IsTrue(File.Exists(l_str_Page))
+    End Sub
+
+    <Test>
+    Public Sub ShowEulaPassesTheEulaToWordPad()
+        Dim l_str_Eula As String = ArgumentPassedTo("write.exe", AddressOf ShowEula)
+        Assert.AreEqual(Application.StartupPath & "/eula.rtf", l_str_Eula)
+        Assert.IsTrue(File.Exists(l_str_Eula))
     End Sub
 
     <Test>
