@@ -12,8 +12,13 @@ Public Class ProgramTests
         RunApp()
     End Sub
 
+    ''' <summary>Raises an event on a control through its protected On... method, as input would.</summary>
+    Private Shared Sub Raise(ByVal l_obj_Control As Control, ByVal l_str_Method As String, ByVal l_obj_Args As EventArgs)
+        GetType(Control).GetMethod(l_str_Method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(l_obj_Control, New Object() {l_obj_Args})
+    End Sub
+
     Private Shared Sub ClickButton(ByVal l_gbc_Button As GraphicButtonControl)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(l_gbc_Button, New Object() {EventArgs.Empty})
+        Raise(l_gbc_Button, "OnClick", EventArgs.Empty)
     End Sub
 
     Private Shared Function SkinButton(ByVal l_enum_Action As g_enum_Actions) As GraphicButtonControl
@@ -30,8 +35,12 @@ Public Class ProgramTests
         Return l_lst_Buttons
     End Function
 
+    Private Shared Function ViewerField(ByVal l_str_Name As String) As Object
+        Return GetType(FontViewerControl).GetField(l_str_Name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(g_obj_FontViewerControl)
+    End Function
+
     Private Shared Function ViewerCurrentFont() As Integer
-        Return CInt(GetType(FontViewerControl).GetField("l_int_CurrentFont", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(g_obj_FontViewerControl))
+        Return CInt(ViewerField("l_int_CurrentFont"))
     End Function
 
     <Test>
@@ -277,6 +286,72 @@ Public Class ProgramTests
         Finally
             Directory.Delete(l_str_Folder, True)
         End Try
+    End Sub
+
+    <Test>
+    Public Sub SplashBuyPassesTheVendorsAddressToIExplore()
+        g_SplashForm.Show()
+        Assert.AreEqual("http://www.fontviewer-vendor.example/", ArgumentPassedTo("IExplore.exe", Sub() ClickButton(DialogButtons(g_SplashForm)(1))))
+        g_SplashForm.Hide()
+    End Sub
+
+    <Test>
+    Public Sub PreviewTextMenuPutsItsTextInThePreviewBox()
+        g_tb_PreviewTextBox.Text = ""
+        g_tb_PreviewTextBox.ContextMenu.MenuItems.Cast(Of MenuItem)().First(Function(m) m.Text = "Numbers").PerformClick()
+        Assert.AreEqual("0123456789", g_tb_PreviewTextBox.Text)
+    End Sub
+
+    <Test>
+    Public Sub AFamilyInTheViewersLetterMenuBecomesTheTopEntry()
+        ' The family whose first entry comes last, so the jump leaves the top of the list.
+        Dim l_obj_Fonts As InternalFontCollectionClass = CType(ViewerField("l_obj_InternalFonts"), InternalFontCollectionClass)
+        Dim l_lst_Seen As New List(Of String)
+        Dim l_int_First As Integer = 0
+        For l_int_Index As Integer = 0 To l_obj_Fonts.Count - 1
+            If Not l_lst_Seen.Contains(l_obj_Fonts(l_int_Index).FontName) Then
+                l_lst_Seen.Add(l_obj_Fonts(l_int_Index).FontName)
+                l_int_First = l_int_Index
+            End If
+        Next
+        Dim l_str_Family As String = l_obj_Fonts(l_int_First).FontName
+        Assert.Greater(l_int_First, 0)
+
+        Dim l_mnu_Letter As MenuItem = g_obj_FontViewerControl.ContextMenu.MenuItems.Cast(Of MenuItem)().First(Function(m) m.Text = l_str_Family.Substring(0, 1).ToUpper)
+        l_mnu_Letter.MenuItems.Cast(Of MenuItem)().First(Function(m) m.Text = l_str_Family).PerformClick()
+        Assert.AreEqual(l_int_First, ViewerCurrentFont())
+    End Sub
+
+    <Test>
+    Public Sub TheUnicodeRangeMenuSetsTheCharacterMapsRange()
+        g_obj_FontViewerControl.ViewMode = g_enum_ViewMode.ShowCharMap
+        Dim l_mnu_Ranges As MenuItem = g_obj_FontViewerControl.ContextMenu.MenuItems.Cast(Of MenuItem)().First(Function(m) m.Text = "Unicode Character Range")
+        l_mnu_Ranges.MenuItems(2).PerformClick()
+        Assert.AreSame(g_UnicodeCharacterSets(2), g_obj_FontViewerControl.UnicodeCharacterSet)
+        g_obj_FontViewerControl.UnicodeCharacterSet = g_UnicodeCharacterSets(0)
+        g_obj_FontViewerControl.ViewMode = g_enum_ViewMode.ShowFonts
+    End Sub
+
+    <Test>
+    Public Sub PageDownScrollsOneEntryAndF12ReloadsAndAppliesTheSkin()
+        Raise(g_MainForm, "OnKeyDown", New KeyEventArgs(Keys.PageDown))
+        Assert.AreEqual(1, ViewerCurrentFont())
+
+        g_Skin.MainScreenWidth = 100
+        g_MainForm.Width = 100
+        Raise(g_MainForm, "OnKeyDown", New KeyEventArgs(Keys.F12))
+        Assert.AreEqual(640, g_Skin.MainScreenWidth)
+        Assert.AreEqual(640, g_MainForm.Width)
+    End Sub
+
+    <Test>
+    Public Sub DraggingTheMainWindowMovesItByTheMousesOffset()
+        g_Prefs.BackGroundPaint = False
+        Dim l_pnt_Start As Point = g_MainForm.Location
+        Raise(g_MainForm, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
+        Raise(g_MainForm, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 15, 13, 0))
+        Raise(g_MainForm, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 15, 13, 0))
+        Assert.AreEqual(New Point(l_pnt_Start.X + 5, l_pnt_Start.Y + 3), g_MainForm.Location)
     End Sub
 
 End Class
