@@ -127,9 +127,9 @@ Module MenuModule
     Public Sub g_mnu_UpdatePreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles g_mnu_UpdatePreview.Click
 
         g_obj_FontViewerControl.PreviewText = g_tb_PreviewTextBox.Text
-        ' CInt throws if the size box is empty or not numeric, and rounds a decimal value, so 12.5
-        ' becomes 12.
-        g_obj_FontViewerControl.PreviewFontSize = CInt(g_tb_PreviewFontSizeBox.Text)
+        ' A size box that holds no size of at least 1, such as an empty one, keeps the viewer's
+        ' size. Val reads text that is not a number as 0, and CInt rounds 12.5 to 12.
+        If Val(g_tb_PreviewFontSizeBox.Text) >= 1 Then g_obj_FontViewerControl.PreviewFontSize = CInt(Val(g_tb_PreviewFontSizeBox.Text))
         ' Text and size are set first so the new preview uses them.
         g_obj_FontViewerControl.GeneratePreview()
 
@@ -210,9 +210,8 @@ Module MenuModule
         g_Prefs.StartupPositionX = g_MainForm.Left
         g_Prefs.StartupPositionY = g_MainForm.Top
         g_Prefs.PreviewText = g_tb_PreviewTextBox.Text
-        ' If the size box is not numeric, CInt throws here, before the save, so nothing is written
-        ' and the application stays open.
-        g_Prefs.PreviewFontSize = CInt(g_tb_PreviewFontSizeBox.Text)
+        ' A size box that holds no size of at least 1 keeps the size last saved.
+        If Val(g_tb_PreviewFontSizeBox.Text) >= 1 Then g_Prefs.PreviewFontSize = CInt(Val(g_tb_PreviewFontSizeBox.Text))
         ' The relative file name resolves against the current working directory, not the
         ' application folder.
         g_Prefs.SavePreferences("prefs.xml")

@@ -174,8 +174,8 @@ Module StartupModule
     '***********************************************************************************************
     Public Sub FontSizeUp()
         Dim l_int_FontSize As Integer
-        ' CInt throws if the box holds text that is not a number.
-        l_int_FontSize = CInt(g_tb_PreviewFontSizeBox.Text)
+        ' Val reads text that is not a number as 0, so an empty box goes up to 1.
+        l_int_FontSize = CInt(Val(g_tb_PreviewFontSizeBox.Text))
         l_int_FontSize = l_int_FontSize + 1
         ' The box is updated before the viewer so that both show the same size.
         g_tb_PreviewFontSizeBox.Text = l_int_FontSize.ToString
@@ -188,7 +188,7 @@ Module StartupModule
     '***********************************************************************************************
     Public Sub FontSizeDown()
         Dim l_int_FontSize As Integer
-        l_int_FontSize = CInt(g_tb_PreviewFontSizeBox.Text)
+        l_int_FontSize = CInt(Val(g_tb_PreviewFontSizeBox.Text))
         l_int_FontSize = l_int_FontSize - 1
         ' The size never goes below 1. There is no matching upper limit in FontSizeUp.
         If l_int_FontSize < 1 Then l_int_FontSize = 1

@@ -96,6 +96,14 @@ Public Class ProgramTests
         ClickButton(SkinButton(g_enum_Actions.FontSizeDown))
         Assert.AreEqual("1", g_tb_PreviewFontSizeBox.Text)
         Assert.AreEqual(1, g_obj_FontViewerControl.PreviewFontSize)
+
+        ' A box that holds no number counts as 0.
+        g_tb_PreviewFontSizeBox.Text = ""
+        ClickButton(SkinButton(g_enum_Actions.FontSizeUp))
+        Assert.AreEqual("1", g_tb_PreviewFontSizeBox.Text)
+        g_tb_PreviewFontSizeBox.Text = "big"
+        ClickButton(SkinButton(g_enum_Actions.FontSizeDown))
+        Assert.AreEqual("1", g_tb_PreviewFontSizeBox.Text)
     End Sub
 
     <Test>
@@ -114,6 +122,11 @@ Public Class ProgramTests
         g_tb_PreviewFontSizeBox.Text = "17"
         ClickButton(SkinButton(g_enum_Actions.UpdatePreview))
         Assert.AreEqual("Sphinx of black quartz", g_obj_FontViewerControl.PreviewText)
+        Assert.AreEqual(17, g_obj_FontViewerControl.PreviewFontSize)
+
+        ' An empty size box keeps the size.
+        g_tb_PreviewFontSizeBox.Text = ""
+        ClickButton(SkinButton(g_enum_Actions.UpdatePreview))
         Assert.AreEqual(17, g_obj_FontViewerControl.PreviewFontSize)
     End Sub
 
@@ -342,6 +355,25 @@ Public Class ProgramTests
         Raise(g_MainForm, "OnKeyDown", New KeyEventArgs(Keys.F12))
         Assert.AreEqual(640, g_Skin.MainScreenWidth)
         Assert.AreEqual(640, g_MainForm.Width)
+    End Sub
+
+    <Test>
+    Public Sub ExitWithAnEmptySizeBoxSavesThePreferencesWithTheSizeLastSaved()
+        Dim l_str_Saved As String = File.ReadAllText(g_str_PreferencesFile)
+        Dim l_int_Size As Integer = g_Prefs.PreviewFontSize
+        g_tb_PreviewTextBox.Text = "Saved on exit"
+        g_tb_PreviewFontSizeBox.Text = ""
+        Try
+            g_mnu_Exit.PerformClick()
+            ' Takes the quit message that Exit posts, so that no later dialog of these tests ends on it.
+            Application.DoEvents()
+            Dim l_obj_Read As New PreferencesClass
+            l_obj_Read.LoadPreferences(g_str_PreferencesFile)
+            Assert.AreEqual("Saved on exit", l_obj_Read.PreviewText)
+            Assert.AreEqual(l_int_Size, l_obj_Read.PreviewFontSize)
+        Finally
+            File.WriteAllText(g_str_PreferencesFile, l_str_Saved)
+        End Try
     End Sub
 
     <Test>
