@@ -725,6 +725,20 @@ Public Class SkinClass
             MainScreenHeight = CInt(GetXMLElement(l_xmldoc_SkinDesc, "Skin/Application/MainScreen/Height"))
             BackGroundImageName = GetXMLElement(l_xmldoc_SkinDesc, "Skin/Application/MainScreen/BackGroundImage")
 
+            'Read information dialog specifications
+            InformationDialogWidth = CInt(GetXMLElement(l_xmldoc_SkinDesc, "Skin/Application/InformationDialog/Width"))
+            InformationDialogHeight = CInt(GetXMLElement(l_xmldoc_SkinDesc, "Skin/Application/InformationDialog/Height"))
+            InformationDialogBackGroundImageName = GetXMLElement(l_xmldoc_SkinDesc, "Skin/Application/InformationDialog/BackGroundImage")
+            InformationTextBox_Height = CInt(GetXMLElement(l_xmldoc_SkinDesc, "Skin/Application/InformationDialog/InformationTextBox/Height"))
+            InformationTextBox_Width = CInt(GetXMLElement(l_xmldoc_SkinDesc, "Skin/Application/InformationDialog/InformationTextBox/Width"))
+            InformationTextBox_PositionY = CInt(GetXMLElement(l_xmldoc_SkinDesc, "Skin/Application/InformationDialog/InformationTextBox/PositionY"))
+            InformationTextBox_PositionX = CInt(GetXMLElement(l_xmldoc_SkinDesc, "Skin/Application/InformationDialog/InformationTextBox/PositionX"))
+            InformationTextBox_FontSize = CInt(GetXMLElement(l_xmldoc_SkinDesc, "Skin/Application/InformationDialog/InformationTextBox/FontSize"))
+            InformationTextBox_FontName = GetXMLElement(l_xmldoc_SkinDesc, "Skin/Application/InformationDialog/InformationTextBox/FontName")
+            InformationTextBox_FontColor = GetXMLElement(l_xmldoc_SkinDesc, "Skin/Application/InformationDialog/InformationTextBox/FontColor")
+            InformationTextBox_BackColor = GetXMLElement(l_xmldoc_SkinDesc, "Skin/Application/InformationDialog/InformationTextBox/BackColor")
+            InformationTextBox_BorderStyle = GetXMLElement(l_xmldoc_SkinDesc, "Skin/Application/InformationDialog/InformationTextBox/BorderStyle")
+
             ' Dimensions and fonts are stored exactly as read. Colours and border styles stay as
             ' strings, and turning them into real values is left to whoever applies the theme.
             PreviewFontSizeBox_Height = CInt(GetXMLElement(l_xmldoc_SkinDesc, "Skin/Application/MainScreen/PreviewFontSizeBox/Height"))
@@ -918,8 +932,7 @@ Public Class SkinClass
 
             'Load the dialog background image (if any)
             Try
-                ' The name used here is whatever InformationDialogBackGroundImageName already
-                ' holds when this line runs.
+                ' The name was read above from InformationDialog/BackGroundImage.
                 InformationDialogBackGroundImage = Image.FromFile(l_str_SkinPath & InformationDialogBackGroundImageName)
             Catch
                 OutputDebugInformation("Could not load InformationDialogBackGroundImage image " & l_str_SkinPath & InformationDialogBackGroundImageName)

@@ -44,6 +44,8 @@ Public Class RulesTests
         Dim l_obj_Skin As New SkinClass
         l_obj_Skin.LoadSkin("Default")
         Assert.AreEqual(640, l_obj_Skin.MainScreenWidth)
+        Assert.AreEqual(292, l_obj_Skin.InformationDialogWidth)
+        Assert.IsNotNull(l_obj_Skin.InformationDialogBackGroundImage)
         Dim l_gbc_Regular As GraphicButtonControl = l_obj_Skin.Buttons.Item(12)
         Assert.AreEqual(g_enum_Actions.ShowRegularStyle, l_gbc_Regular.Action)
         Assert.AreEqual(g_enum_ButtonMode.CheckBox, l_gbc_Regular.Mode)
