@@ -2,7 +2,7 @@ Imports System.Drawing.Drawing2D
 
 ''' <summary>
 ''' Borderless form (set in the designer), so moving it is done by the mouse handlers below. The
-''' designer wires Load, Activated and the mouse events.
+''' designer wires Load, VisibleChanged and the mouse events.
 ''' </summary>
 Public Class PreferencesForm
 
