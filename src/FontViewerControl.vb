@@ -60,6 +60,11 @@ Public Class FontViewerControl
     ''' Index of the first entry drawn in font mode, and of the font used by the character map.
     ''' </summary>
     Private l_int_CurrentFont As Integer = 0
+    ''' <summary>
+    ''' True while l_img_OffScreen holds the whole list that GeneratePreview2 drew, so a paint in
+    ''' font mode shows it as it is.
+    ''' </summary>
+    Private l_boo_KeepOffScreen As Boolean = False
 
     Private l_obj_ContextMenu As New ContextMenu
     Private l_obj_ViewMode As New MenuItem("View Mode")
@@ -281,6 +286,11 @@ Public Class FontViewerControl
         l_img_OffScreen = New Bitmap(Me.Width, Me.Height, PixelFormat.Format32bppPArgb)
 
         Dim l_obj_Graphics As Graphics = Graphics.FromImage(l_img_OffScreen)
+        ' One brush per colour serves the whole build. They and the Graphics are disposed at the
+        ' end, and each header font when the next one replaces it.
+        Dim l_obj_BackBrush As New SolidBrush(Me.BackColor)
+        Dim l_obj_ForeBrush As New SolidBrush(Me.ForeColor)
+        Dim l_obj_HeaderFontBrush As New SolidBrush(ColorTranslator.FromHtml(HeaderFontColor))
 
         If AntiAlias Then
             l_obj_Graphics.TextRenderingHint() = Drawing.Text.TextRenderingHint.AntiAlias
@@ -289,7 +299,7 @@ Public Class FontViewerControl
         End If
 
         If FillBackGround Then
-            l_obj_Graphics.FillRectangle(New SolidBrush(Me.BackColor), 0, 0, l_img_OffScreen.Width, l_img_OffScreen.Height)
+            l_obj_Graphics.FillRectangle(l_obj_BackBrush, 0, 0, l_img_OffScreen.Width, l_img_OffScreen.Height)
         Else
             ' Setting BackColor to Transparent depends on SupportsTransparentBackColor being set
             ' in the constructor.
@@ -298,6 +308,7 @@ Public Class FontViewerControl
 
         ' HeaderFont is rebuilt from HeaderFontName and HeaderFontSize on every build. Those two
         ' settings therefore override any font given through the HeaderFont property.
+        If Not HeaderFont Is Nothing Then HeaderFont.Dispose()
         HeaderFont = New Drawing.Font(HeaderFontName, HeaderFontSize)
 
         ' Vertical scrolling moves by whole entries, starting at l_int_CurrentFont. Drawing stops
@@ -310,10 +321,12 @@ Public Class FontViewerControl
                 ' The header band is the header font height plus DisplayBufferY, and its text is
                 ' drawn DisplayBufferY / 2 down. With a height of 16 and a buffer of 8 this gives
                 ' a 24-pixel band with the text 4 pixels down.
-                l_obj_Graphics.FillRectangle(New SolidBrush(Drawing.ColorTranslator.FromHtml(HeaderBackColor)), 0, l_int_YOffset, l_img_OffScreen.Width, HeaderFont.Height + DisplayBufferY)
+                Using l_obj_HeaderBackBrush As New SolidBrush(Drawing.ColorTranslator.FromHtml(HeaderBackColor))
+                    l_obj_Graphics.FillRectangle(l_obj_HeaderBackBrush, 0, l_int_YOffset, l_img_OffScreen.Width, HeaderFont.Height + DisplayBufferY)
+                End Using
             End If
 
-            l_obj_Graphics.DrawString(l_obj_CurrentFont.FontName & " (" & l_obj_CurrentFont.FontStyle.ToString & ")", HeaderFont, New SolidBrush(ColorTranslator.FromHtml(HeaderFontColor)), DisplayBufferX, l_int_YOffset + DisplayBufferY / 2)
+            l_obj_Graphics.DrawString(l_obj_CurrentFont.FontName & " (" & l_obj_CurrentFont.FontStyle.ToString & ")", HeaderFont, l_obj_HeaderFontBrush, DisplayBufferX, l_int_YOffset + DisplayBufferY / 2)
 
             l_int_YOffset += HeaderFont.Height + DisplayBufferY
 
@@ -321,7 +334,7 @@ Public Class FontViewerControl
             ' added after the sample.
             l_obj_Size = l_obj_CurrentFont.FontSize
 
-            l_obj_Graphics.DrawString(PreviewText, l_obj_CurrentFont.Font, New SolidBrush(Me.ForeColor), DisplayBufferX, l_int_YOffset + DisplayBufferY / 2)
+            l_obj_Graphics.DrawString(PreviewText, l_obj_CurrentFont.Font, l_obj_ForeBrush, DisplayBufferX, l_int_YOffset + DisplayBufferY / 2)
 
             ' Adding a SizeF height to an Integer rounds it, so a height of 54.4 adds 54.
             l_int_YOffset += l_obj_Size.Height
@@ -329,6 +342,11 @@ Public Class FontViewerControl
             If l_int_YOffset >= Me.Height Then Exit For
 
         Next
+
+        l_obj_Graphics.Dispose()
+        l_obj_BackBrush.Dispose()
+        l_obj_ForeBrush.Dispose()
+        l_obj_HeaderFontBrush.Dispose()
 
     End Sub
 
@@ -356,7 +374,9 @@ Public Class FontViewerControl
         l_int_ScrollOffsetY = 0
 
         l_int_CurrentFont = 0
+        l_boo_KeepOffScreen = False
 
+        If Not HeaderFont Is Nothing Then HeaderFont.Dispose()
         HeaderFont = New Drawing.Font(HeaderFontName, HeaderFontSize)
         l_obj_InternalFonts = New InternalFontCollectionClass
 
@@ -470,11 +490,12 @@ Public Class FontViewerControl
         l_int_ScrollOffsetX = 0
         l_int_ScrollOffsetY = 0
 
+        If Not HeaderFont Is Nothing Then HeaderFont.Dispose()
         HeaderFont = New Drawing.Font(HeaderFontName, HeaderFontSize)
 
-        ' Starts at index 1, as the drawing pass below does, so both passes cover the same
-        ' families.
-        For l_int_FontIndex = 1 To l_obj_InstalledFonts.Families.Length - 1
+        ' Starts at index 0, as the drawing pass below does, so both passes cover the same
+        ' families. Each entry's height counts its header band, as the drawing pass lays it out.
+        For l_int_FontIndex = 0 To l_obj_InstalledFonts.Families.Length - 1
 
             l_obj_FontFamily = l_obj_InstalledFonts.Families(l_int_FontIndex)
 
@@ -484,7 +505,7 @@ Public Class FontViewerControl
                     If l_obj_Size.Width > l_int_Width Then
                         l_int_Width = l_obj_Size.Width
                     End If
-                    l_int_YOffset += l_obj_Size.Height
+                    l_int_YOffset += HeaderFont.Height + DisplayBufferY + l_obj_Size.Height
                 End If
             End If
 
@@ -494,7 +515,7 @@ Public Class FontViewerControl
                     If l_obj_Size.Width > l_int_Width Then
                         l_int_Width = l_obj_Size.Width
                     End If
-                    l_int_YOffset += l_obj_Size.Height
+                    l_int_YOffset += HeaderFont.Height + DisplayBufferY + l_obj_Size.Height
                 End If
             End If
 
@@ -504,7 +525,7 @@ Public Class FontViewerControl
                     If l_obj_Size.Width > l_int_Width Then
                         l_int_Width = l_obj_Size.Width
                     End If
-                    l_int_YOffset += l_obj_Size.Height
+                    l_int_YOffset += HeaderFont.Height + DisplayBufferY + l_obj_Size.Height
                 End If
             End If
 
@@ -533,7 +554,7 @@ Public Class FontViewerControl
 
         l_int_YOffset = 0
 
-        For l_int_FontIndex = 1 To l_obj_InstalledFonts.Families.Length - 1
+        For l_int_FontIndex = 0 To l_obj_InstalledFonts.Families.Length - 1
 
             l_obj_FontFamily = l_obj_InstalledFonts.Families(l_int_FontIndex)
 
@@ -593,6 +614,7 @@ Public Class FontViewerControl
         l_obj_Graphics.Dispose()
         l_obj_Graphics = Nothing
 
+        l_boo_KeepOffScreen = True
         Me.Invalidate()
 
     End Sub
@@ -653,7 +675,7 @@ Public Class FontViewerControl
         Dim l_obj_Size As SizeF
 
         Dim l_obj_Graphics As Graphics
-        Dim l_obj_GraphicsNew As Graphics
+        Dim l_obj_GraphicsNew As Graphics = Nothing
 
         Dim l_int_YOffset As Integer
         Dim l_int_XOffset As Integer
@@ -663,7 +685,7 @@ Public Class FontViewerControl
         Dim l_int_Count As Integer
         Dim l_int_End As Integer
 
-        Dim l_obj_Bitmap As Bitmap
+        Dim l_obj_Bitmap As Bitmap = Nothing
         Dim l_int_Columns As Integer
 
         Dim l_obj_HeaderWidth As SizeF
@@ -678,6 +700,13 @@ Public Class FontViewerControl
 
         l_img_OffScreen = New Bitmap(Me.Width, Me.Height, PixelFormat.Format32bppPArgb)
         l_obj_Graphics = Graphics.FromImage(l_img_OffScreen)
+        l_boo_KeepOffScreen = False
+        ' One brush or pen per colour serves the whole build, and all are disposed at the end.
+        Dim l_obj_BackBrush As New SolidBrush(Me.BackColor)
+        Dim l_obj_ForeBrush As New SolidBrush(Me.ForeColor)
+        Dim l_obj_HeaderBackBrush As New SolidBrush(Drawing.ColorTranslator.FromHtml(HeaderBackColor))
+        Dim l_obj_HeaderFontBrush As New SolidBrush(ColorTranslator.FromHtml(HeaderFontColor))
+        Dim l_obj_HeaderBackPen As New Pen(Drawing.ColorTranslator.FromHtml(HeaderBackColor))
         ' Measured with the HeaderFont left by GeneratePreview or an earlier build, because it is
         ' recreated only further down.
         l_obj_HeaderWidth = l_obj_Graphics.MeasureString("U+0000", HeaderFont)
@@ -690,11 +719,12 @@ Public Class FontViewerControl
         End If
 
         If FillBackGround Then
-            l_obj_Graphics.FillRectangle(New SolidBrush(Me.BackColor), 0, 0, l_img_OffScreen.Width, l_img_OffScreen.Height)
+            l_obj_Graphics.FillRectangle(l_obj_BackBrush, 0, 0, l_img_OffScreen.Width, l_img_OffScreen.Height)
         Else
             Me.BackColor = Color.Transparent
         End If
 
+        If Not HeaderFont Is Nothing Then HeaderFont.Dispose()
         HeaderFont = New Drawing.Font(HeaderFontName, HeaderFontSize)
         l_int_YOffset = 0
         l_int_XOffset = DisplayBufferX
@@ -704,7 +734,7 @@ Public Class FontViewerControl
         l_obj_CurrentFont = l_obj_InternalFonts.Item(l_int_CurrentFont)
 
         If FillHeaderBackGround Then
-            l_obj_Graphics.FillRectangle(New SolidBrush(Drawing.ColorTranslator.FromHtml(HeaderBackColor)), 0, l_int_YOffset, l_img_OffScreen.Width, HeaderFont.Height + DisplayBufferY)
+            l_obj_Graphics.FillRectangle(l_obj_HeaderBackBrush, 0, l_int_YOffset, l_img_OffScreen.Width, HeaderFont.Height + DisplayBufferY)
         End If
 
 
@@ -712,7 +742,7 @@ Public Class FontViewerControl
         l_str_Label = UnicodeCharacterSet.Name & "(" & UnicodeCharacterSet.RangeStart & " - " & UnicodeCharacterSet.RangeEnd & ") "
         l_str_Label = l_str_Label & " for " & l_obj_CurrentFont.FontName
 
-        l_obj_Graphics.DrawString(l_str_Label, HeaderFont, New SolidBrush(ColorTranslator.FromHtml(HeaderFontColor)), DisplayBufferX, l_int_YOffset + DisplayBufferY / 2)
+        l_obj_Graphics.DrawString(l_str_Label, HeaderFont, l_obj_HeaderFontBrush, DisplayBufferX, l_int_YOffset + DisplayBufferY / 2)
 
         l_str_Label = ""
 
@@ -762,20 +792,20 @@ Public Class FontViewerControl
             End If
 
             If FillBackGround Then
-                l_obj_GraphicsNew.FillRectangle(New SolidBrush(Me.BackColor), 0, 0, l_obj_Size.Width(), l_obj_Size.Height - (DisplayBufferY + HeaderFont.GetHeight))
+                l_obj_GraphicsNew.FillRectangle(l_obj_BackBrush, 0, 0, l_obj_Size.Width(), l_obj_Size.Height - (DisplayBufferY + HeaderFont.GetHeight))
             End If
 
             ' ChrW takes values only up to &HFFFF. For codes above that, the cell keeps its
             ' background and label.
             Try
-                l_obj_GraphicsNew.DrawString(ChrW(l_int_Loop), l_obj_CurrentFont.Font, New SolidBrush(Me.ForeColor), DisplayBufferX, DisplayBufferY / 2)
+                l_obj_GraphicsNew.DrawString(ChrW(l_int_Loop), l_obj_CurrentFont.Font, l_obj_ForeBrush, DisplayBufferX, DisplayBufferY / 2)
             Catch
             End Try
 
             If FillHeaderBackGround Then
                 ' The label strip along the bottom of each cell is drawn in the header colour. A
                 ' one-pixel border in the same colour frames the cell.
-                l_obj_GraphicsNew.FillRectangle(New SolidBrush(Drawing.ColorTranslator.FromHtml(HeaderBackColor)), 0, l_obj_Size.Height - (HeaderFont.GetHeight + DisplayBufferY), l_obj_Size.Width, l_obj_Size.Height)
+                l_obj_GraphicsNew.FillRectangle(l_obj_HeaderBackBrush, 0, l_obj_Size.Height - (HeaderFont.GetHeight + DisplayBufferY), l_obj_Size.Width, l_obj_Size.Height)
             End If
 
 
@@ -785,8 +815,8 @@ Public Class FontViewerControl
             l_str_Label = l_str_Label.PadLeft(4, CChar("0"))
             l_str_Label = "U+" & l_str_Label
 
-            l_obj_GraphicsNew.DrawString(l_str_Label, HeaderFont, New SolidBrush(ColorTranslator.FromHtml(HeaderFontColor)), DisplayBufferX, (l_obj_Size.Height - (HeaderFont.GetHeight + DisplayBufferY / 2)))
-            l_obj_GraphicsNew.DrawRectangle(New Pen(Drawing.ColorTranslator.FromHtml(HeaderBackColor)), 0, 0, l_obj_Size.Width - 1, l_obj_Size.Height - 1)
+            l_obj_GraphicsNew.DrawString(l_str_Label, HeaderFont, l_obj_HeaderFontBrush, DisplayBufferX, (l_obj_Size.Height - (HeaderFont.GetHeight + DisplayBufferY / 2)))
+            l_obj_GraphicsNew.DrawRectangle(l_obj_HeaderBackPen, 0, 0, l_obj_Size.Width - 1, l_obj_Size.Height - 1)
 
             'Is it greater than the client area?
             If (l_int_XOffset + l_obj_Bitmap.Width()) > Me.ClientSize.Width Then
@@ -807,16 +837,26 @@ Public Class FontViewerControl
             l_obj_Bitmap = Nothing
         Next
 
+        ' After an Exit For the last cell's bitmap and its Graphics are still open.
+        If Not l_obj_Bitmap Is Nothing Then l_obj_GraphicsNew.Dispose() : l_obj_Bitmap.Dispose()
+        l_obj_Graphics.Dispose()
+        l_obj_BackBrush.Dispose()
+        l_obj_ForeBrush.Dispose()
+        l_obj_HeaderBackBrush.Dispose()
+        l_obj_HeaderFontBrush.Dispose()
+        l_obj_HeaderBackPen.Dispose()
+
     End Sub
 
     ''' <summary>
-    ''' Every paint rebuilds the off-screen image for the current mode from scratch, then copies the
-    ''' part at the scroll offset. Scroll and menu actions only change state and call Invalidate.
+    ''' Every paint rebuilds the off-screen image for the current mode from scratch, except the whole
+    ''' list drawn by GeneratePreview2, then copies the part at the scroll offset. Scroll and menu
+    ''' actions only change state and call Invalidate.
     ''' </summary>
     Protected Overrides Sub OnPaint(ByVal pe As System.Windows.Forms.PaintEventArgs)
 
         If ViewMode = g_enum_ViewMode.ShowFonts Then
-            BuildScreen()
+            If Not l_boo_KeepOffScreen Then BuildScreen()
         Else
             BuildCharMap()
         End If

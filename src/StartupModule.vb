@@ -297,7 +297,7 @@ Module StartupModule
         l_rect_Rect.Width = l_obj_Form.Width - 1
 
         'Draw the screen grab rectangle
-        l_obj_Graphics.DrawRectangle(New Pen(Color.Black), l_rect_Rect)
+        l_obj_Graphics.DrawRectangle(Pens.Black, l_rect_Rect)
 
         'Clean up
         l_obj_Graphics.Dispose()

@@ -377,6 +377,16 @@ Public Class ProgramTests
     End Sub
 
     <Test>
+    Public Sub TheWholeListThatGeneratePreview2DrawsOutlivesARepaint()
+        g_obj_FontViewerControl.GeneratePreview2()
+        Dim l_img_Whole As Object = ViewerField("l_img_OffScreen")
+        Using l_bmp_Screen As New Bitmap(g_obj_FontViewerControl.Width, g_obj_FontViewerControl.Height), l_obj_Graphics As Graphics = Graphics.FromImage(l_bmp_Screen)
+            Raise(g_obj_FontViewerControl, "OnPaint", New PaintEventArgs(l_obj_Graphics, g_obj_FontViewerControl.ClientRectangle))
+        End Using
+        Assert.AreSame(l_img_Whole, ViewerField("l_img_OffScreen"))
+    End Sub
+
+    <Test>
     Public Sub DraggingTheMainWindowMovesItByTheMousesOffset()
         g_Prefs.BackGroundPaint = False
         Dim l_pnt_Start As Point = g_MainForm.Location
