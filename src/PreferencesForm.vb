@@ -81,7 +81,7 @@ Public Class PreferencesForm
     ''' Reloads the checkbox from g_Prefs each time the form is shown, so changes made without Apply
     ''' are discarded.
     ''' </summary>
-    Private Sub PreferencesFormActivated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PreferencesFormVisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs)
 
         If g_Prefs.BackGroundPaint Then
             chk_Paint.CheckState = CheckState.Checked

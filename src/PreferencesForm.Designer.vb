@@ -41,7 +41,7 @@ Partial Class PreferencesForm
         Me.Name = "PreferencesForm"
         Me.Text = "fObserver : Preferences"
         AddHandler Load, New System.EventHandler(AddressOf Me.PreferencesFormLoad)
-        AddHandler VisibleChanged, New System.EventHandler(AddressOf Me.PreferencesFormActivated)
+        AddHandler VisibleChanged, New System.EventHandler(AddressOf Me.PreferencesFormVisibleChanged)
         AddHandler MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.PreferencesFormMouseDown)
         AddHandler MouseUp, New System.Windows.Forms.MouseEventHandler(AddressOf Me.PreferencesFormMouseUp)
         AddHandler MouseMove, New System.Windows.Forms.MouseEventHandler(AddressOf Me.PreferencesFormMouseMove)
