@@ -530,22 +530,22 @@ Module StartupModule
         ' The collection is cleared only after a successful load, so an unreadable file leaves any
         ' earlier sets in place.
         If l_boo_Result = True Then
-            Dim l_cWikiNode As XmlNode
+            Dim l_obj_CharacterSetNode As XmlNode
             Dim l_obj_XMLNodeList As XmlNodeList
             l_obj_XMLNodeList = l_obj_XMLDocument.SelectNodes("Unicode/CharacterSets/CharacterSet")
             g_UnicodeCharacterSets.Clear()
             Dim l_obj_NewCharacterSet As UnicodeCharacterSetClass
-            Dim l_str_FontName As String
+            Dim l_str_Name As String
             Dim l_str_RangeStart As String
             Dim l_str_RangeEnd As String
-            For Each l_cWikiNode In l_obj_XMLNodeList
+            For Each l_obj_CharacterSetNode In l_obj_XMLNodeList
                 l_obj_NewCharacterSet = New UnicodeCharacterSetClass
                 ' Every CharacterSet needs Name, RangeStart and RangeEnd children. A missing one
                 ' throws here with no handler, and the sets before it stay added.
-                l_str_FontName = l_cWikiNode.SelectSingleNode("Name").InnerText()
-                l_str_RangeStart = l_cWikiNode.SelectSingleNode("RangeStart").InnerText()
-                l_str_RangeEnd = l_cWikiNode.SelectSingleNode("RangeEnd").InnerText()
-                l_obj_NewCharacterSet.Name = l_str_FontName
+                l_str_Name = l_obj_CharacterSetNode.SelectSingleNode("Name").InnerText()
+                l_str_RangeStart = l_obj_CharacterSetNode.SelectSingleNode("RangeStart").InnerText()
+                l_str_RangeEnd = l_obj_CharacterSetNode.SelectSingleNode("RangeEnd").InnerText()
+                l_obj_NewCharacterSet.Name = l_str_Name
                 ' The range bounds are stored as the raw text from the file and are not parsed
                 ' here.
                 l_obj_NewCharacterSet.RangeStart = l_str_RangeStart
