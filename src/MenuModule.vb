@@ -214,7 +214,7 @@ Module MenuModule
         If Val(g_tb_PreviewFontSizeBox.Text) >= 1 Then g_Prefs.PreviewFontSize = CInt(Val(g_tb_PreviewFontSizeBox.Text))
         ' The relative file name resolves against the current working directory, not the
         ' application folder.
-        g_Prefs.SavePreferences("prefs.xml")
+        g_Prefs.SavePreferences(g_str_PreferencesFile)
         ' Preferences must be saved before this call ends the message loop.
         Application.Exit()
     End Sub
