@@ -274,7 +274,7 @@ Public Class FontViewerControl
 
         Dim l_int_FontIndex As Integer
 
-        Dim l_obj_CurrentFont As New InternalFontClass
+        Dim l_obj_CurrentFont As InternalFontClass
         Dim l_obj_Size As SizeF
         Dim l_int_YOffset As Integer = 0
 
@@ -680,7 +680,7 @@ Public Class FontViewerControl
         Dim l_int_YOffset As Integer
         Dim l_int_XOffset As Integer
 
-        Dim l_obj_CurrentFont As New InternalFontClass
+        Dim l_obj_CurrentFont As InternalFontClass
 
         Dim l_int_Count As Integer
         Dim l_int_End As Integer
@@ -812,7 +812,7 @@ Public Class FontViewerControl
             ' Pads to at least four hex digits: 65 gives "41", then "U+0041". Codes above &HFFFF
             ' keep five or more digits.
             l_str_Label = Hex(l_int_Loop)
-            l_str_Label = l_str_Label.PadLeft(4, CChar("0"))
+            l_str_Label = l_str_Label.PadLeft(4, "0"c)
             l_str_Label = "U+" & l_str_Label
 
             l_obj_GraphicsNew.DrawString(l_str_Label, HeaderFont, l_obj_HeaderFontBrush, DisplayBufferX, (l_obj_Size.Height - (HeaderFont.GetHeight + DisplayBufferY / 2)))
@@ -995,7 +995,7 @@ Public Class FontViewerControl
     End Sub
 
     Private Sub UnicodeMenu_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Dim l_obj_MenuItem As New System.Windows.Forms.MenuItem
+        Dim l_obj_MenuItem As MenuItem
 
         l_obj_MenuItem = CType(sender, MenuItem)
 
@@ -1008,8 +1008,8 @@ Public Class FontViewerControl
 
     Private Sub ContextMenu_Click(ByVal sender As Object, ByVal e As EventArgs)
 
-        Dim l_obj_MenuItem As New System.Windows.Forms.MenuItem
-        Dim l_obj_CurrentFont As New InternalFontClass
+        Dim l_obj_MenuItem As MenuItem
+        Dim l_obj_CurrentFont As InternalFontClass
         Dim l_int_FontIndex As Integer
 
         l_obj_MenuItem = CType(sender, MenuItem)
@@ -1030,8 +1030,8 @@ Public Class FontViewerControl
     Public Sub BuildContextMenu()
 
         Dim l_str_CurrentLetter As String
-        Dim l_obj_ParentMenu As New MenuItem
-        Dim l_obj_ChildMenu As New MenuItem
+        Dim l_obj_ParentMenu As MenuItem
+        Dim l_obj_ChildMenu As MenuItem
         Dim l_int_FontIndex As Integer
         Dim l_str_FirstLetter As String
         Dim l_str_CurrentFontName As String

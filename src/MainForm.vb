@@ -114,12 +114,8 @@ Public Class MainForm
         ' e.X is relative to the form, which moves with the cursor, so the grabbed point stays
         ' under the pointer.
         If l_boo_MouseDown = True Then
-            Dim frm As Form
-            frm = Me.FindForm
-            frm.Left = frm.Left + (e.X - l_int_MouseDownX)
-
-            frm = Me.FindForm
-            frm.Top = frm.Top + (e.Y - l_int_MouseDownY)
+            Me.FindForm.Left = Me.FindForm.Left + (e.X - l_int_MouseDownX)
+            Me.FindForm.Top = Me.FindForm.Top + (e.Y - l_int_MouseDownY)
 
         End If
 

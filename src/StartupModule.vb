@@ -381,10 +381,8 @@ Module StartupModule
             ' text it cannot parse.
             .BackColor = System.Drawing.ColorTranslator.FromHtml(g_Skin.PreviewFontSizeBox_BackColor)
             .ForeColor = System.Drawing.ColorTranslator.FromHtml(g_Skin.PreviewFontSizeBox_FontColor)
-            Dim l_fnt_Temp As System.Drawing.Font
             ' The size is taken in points, because this Font constructor uses points by default.
-            l_fnt_Temp = New Font(g_Skin.PreviewFontSizeBox_FontName, g_Skin.PreviewFontSizeBox_FontSize)
-            .Font = l_fnt_Temp
+            .Font = New Font(g_Skin.PreviewFontSizeBox_FontName, g_Skin.PreviewFontSizeBox_FontSize)
 
             ' The match ignores case. Any value other than these three leaves the current border
             ' style as it is.
@@ -412,9 +410,7 @@ Module StartupModule
             .Width = g_Skin.PreviewTextBox_Width
             .BackColor = System.Drawing.ColorTranslator.FromHtml(g_Skin.PreviewTextBox_BackColor)
             .ForeColor = System.Drawing.ColorTranslator.FromHtml(g_Skin.PreviewTextBox_FontColor)
-            Dim l_fnt_Temp As System.Drawing.Font
-            l_fnt_Temp = New Font(g_Skin.PreviewTextBox_FontName, g_Skin.PreviewTextBox_FontSize)
-            .Font = l_fnt_Temp
+            .Font = New Font(g_Skin.PreviewTextBox_FontName, g_Skin.PreviewTextBox_FontSize)
 
             Select Case g_Skin.PreviewTextBox_BorderStyle.ToUpper
                 Case "SINGLE"
@@ -477,9 +473,6 @@ Module StartupModule
     '* Description: Displays the help file.                                                         *
     '***********************************************************************************************
     Public Sub ShowHelp()
-        Dim l_obj_ProcessInfo As ProcessStartInfo
-        l_obj_ProcessInfo = New ProcessStartInfo
-        l_obj_ProcessInfo.WindowStyle = ProcessWindowStyle.Normal
         ' The help page is opened in Internet Explorer by name, not through the default browser.
         Process.Start("IExplore.exe", Application.StartupPath + "/help/help1.html")
     End Sub
@@ -489,9 +482,6 @@ Module StartupModule
     '* Description: Displays the product website.                                                   *
     '***********************************************************************************************
     Public Sub ShowWebsite()
-        Dim l_obj_ProcessInfo As ProcessStartInfo
-        l_obj_ProcessInfo = New ProcessStartInfo
-        l_obj_ProcessInfo.WindowStyle = ProcessWindowStyle.Normal
         Process.Start("IExplore.exe", "http://www.fontviewer-vendor.example/")
     End Sub
 
@@ -500,9 +490,6 @@ Module StartupModule
     '* Description: Displays the eula file.                                                         *
     '***********************************************************************************************
     Public Sub ShowEula()
-        Dim l_obj_ProcessInfo As ProcessStartInfo
-        l_obj_ProcessInfo = New ProcessStartInfo
-        l_obj_ProcessInfo.WindowStyle = ProcessWindowStyle.Normal
         ' The EULA is opened in WordPad (write.exe) by name, not through the .rtf file association.
         Process.Start("write.exe", Application.StartupPath + "/eula.rtf")
     End Sub
