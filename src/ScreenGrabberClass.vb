@@ -5,7 +5,7 @@ Imports System.Drawing.Imaging
 ''' </summary>
 Public Class ScreenGrabberClass
 
-#Region "Grab screen - imports and functions"
+#Region "Grab screen"
 
     Public oBackground As Bitmap
 

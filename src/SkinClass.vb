@@ -829,7 +829,7 @@ Public Class SkinClass
                     l_graphicbutton_New.Mode = g_enum_ButtonMode.CheckBox
                 End If
 
-                'Load recessive skin images
+                'Load normal and over skin images
                 Try
                     ' Each image sits in its own Try so that a missing element or a missing file
                     ' skips only that image and the rest still load. A skipped image leaves the
