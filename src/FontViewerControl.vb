@@ -359,7 +359,7 @@ Public Class FontViewerControl
         Dim l_obj_FontFamily As FontFamily()
         Dim l_obj_CurrentInternalFont As InternalFontClass
 
-        Dim l_int_HighestCount As Integer = 0
+        Dim l_int_HighestWidth As Integer = 0
         Dim l_int_FontFamilyCount As Integer
 
         Dim l_obj_DirectoryInfo As DirectoryInfo
@@ -415,8 +415,8 @@ Public Class FontViewerControl
             If ShowRegularFontStyle Then 'and if the font VERSION supports REGULAR
                 If l_obj_FontFamily(l_int_FontIndex).IsStyleAvailable(FontStyle.Regular) Then
                     l_obj_Size = MeasureFont(l_obj_FontFamily(l_int_FontIndex).Name, PreviewFontSize, FontStyle.Regular)
-                    If l_obj_Size.Width > l_int_HighestCount Then
-                        l_int_HighestCount = l_obj_Size.Width
+                    If l_obj_Size.Width > l_int_HighestWidth Then
+                        l_int_HighestWidth = l_obj_Size.Width
                     End If
                     l_obj_CurrentInternalFont = New InternalFontClass
                     l_obj_CurrentInternalFont.Font = New Drawing.Font(l_obj_FontFamily(l_int_FontIndex), PreviewFontSize, FontStyle.Regular)
@@ -430,8 +430,8 @@ Public Class FontViewerControl
             If ShowBoldFontStyle Then
                 If l_obj_FontFamily(l_int_FontIndex).IsStyleAvailable(FontStyle.Bold) Then
                     l_obj_Size = MeasureFont(l_obj_FontFamily(l_int_FontIndex).Name, PreviewFontSize, FontStyle.Bold)
-                    If l_obj_Size.Width > l_int_HighestCount Then
-                        l_int_HighestCount = l_obj_Size.Width
+                    If l_obj_Size.Width > l_int_HighestWidth Then
+                        l_int_HighestWidth = l_obj_Size.Width
                     End If
                     l_obj_CurrentInternalFont = New InternalFontClass
                     l_obj_CurrentInternalFont.Font = New Drawing.Font(l_obj_FontFamily(l_int_FontIndex), PreviewFontSize, FontStyle.Bold)
@@ -446,8 +446,8 @@ Public Class FontViewerControl
             If ShowItalicFontStyle Then
                 If l_obj_FontFamily(l_int_FontIndex).IsStyleAvailable(FontStyle.Italic) Then
                     l_obj_Size = MeasureFont(l_obj_FontFamily(l_int_FontIndex).Name, PreviewFontSize, FontStyle.Italic)
-                    If l_obj_Size.Width > l_int_HighestCount Then
-                        l_int_HighestCount = l_obj_Size.Width
+                    If l_obj_Size.Width > l_int_HighestWidth Then
+                        l_int_HighestWidth = l_obj_Size.Width
                     End If
                     l_obj_CurrentInternalFont = New InternalFontClass
                     l_obj_CurrentInternalFont.Font = New Drawing.Font(l_obj_FontFamily(l_int_FontIndex), PreviewFontSize, FontStyle.Italic)
@@ -682,7 +682,7 @@ Public Class FontViewerControl
 
         Dim l_obj_CurrentFont As InternalFontClass
 
-        Dim l_int_Count As Integer
+        Dim l_int_Start As Integer
         Dim l_int_End As Integer
 
         Dim l_obj_Bitmap As Bitmap = Nothing
@@ -753,9 +753,9 @@ Public Class FontViewerControl
 
         ' RangeStart and RangeEnd are hex strings, so "0041" reads as &H0041, which is 65.
         ' Anything below 33 is raised to 33, just past the space.
-        l_int_Count = Val("&H" & l_str_CharStart)
-        If l_int_Count < 33 Then
-            l_int_Count = 33 'Start AFTER the SPACE and CONTROL CHARACTERS!
+        l_int_Start = Val("&H" & l_str_CharStart)
+        If l_int_Start < 33 Then
+            l_int_Start = 33 'Start AFTER the SPACE and CONTROL CHARACTERS!
         End If
 
         l_int_End = Val("&H" & l_str_CharEnd)
@@ -780,7 +780,7 @@ Public Class FontViewerControl
 
         ' Vertical scrolling in the character map skips whole rows of codes. With start 33, 10
         ' columns and RowCount 3, drawing begins at 33 + 30 = 63.
-        For l_int_Loop = l_int_Count + (l_int_Columns * RowCount) To l_int_End
+        For l_int_Loop = l_int_Start + (l_int_Columns * RowCount) To l_int_End
 
             l_obj_Bitmap = New Bitmap(l_obj_Size.Width(), l_obj_Size.Height(), PixelFormat.Format32bppPArgb)
             l_obj_GraphicsNew = Graphics.FromImage(l_obj_Bitmap)
