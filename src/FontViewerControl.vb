@@ -286,8 +286,9 @@ Public Class FontViewerControl
         l_img_OffScreen = New Bitmap(Me.Width, Me.Height, PixelFormat.Format32bppPArgb)
 
         Dim l_obj_Graphics As Graphics = Graphics.FromImage(l_img_OffScreen)
-        ' One brush per colour serves the whole build. They and the Graphics are disposed at the
-        ' end, and each header font when the next one replaces it.
+        ' One brush per colour serves the whole build, except the header band's, which is made
+        ' only where a band is filled. They and the Graphics are disposed at the end, and each
+        ' header font when the next one replaces it.
         Dim l_obj_BackBrush As New SolidBrush(Me.BackColor)
         Dim l_obj_ForeBrush As New SolidBrush(Me.ForeColor)
         Dim l_obj_HeaderFontBrush As New SolidBrush(ColorTranslator.FromHtml(HeaderFontColor))
